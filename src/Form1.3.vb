@@ -6,6 +6,10 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 #Region "initialise"
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        initialiseSquare()
+    End Sub
+
     Public Sub initialiseSquare()
         Dim increment As Integer = increment + 2
         Dim increment2 As Integer = 2

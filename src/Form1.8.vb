@@ -308,7 +308,7 @@ Partial Public Class Form1
                     writeFILE.WriteLine(c_cells(m, t).groupnum)
                     writeFILE.WriteLine(c_cells(m, t).groupTot)
                     For o = 1 To 9
-                        writeFILE.WriteLine(c_cells(m, t).possibilities(o))
+                        writeFILE.WriteLine(c_cells(m, t).pencilmark(o))
                     Next o
                     writeFILE.WriteLine(c_cells(m, t).row)
                     writeFILE.WriteLine(c_cells(m, t).val)
@@ -332,6 +332,56 @@ Partial Public Class Form1
             Next m
             writeFILE.Close()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads GRIDS.SDK back in the order savemyoldgame writes it. With no saved game yet a new
+    ''' game is made instead.
+    ''' </summary>
+    Sub loadmyOLDgame()
+        Dim filename As String
+        filename = Application.StartupPath & "\GRIDS.SDK"
+        If Not System.IO.File.Exists(filename) Then
+            gimmeanewgame()
+            Exit Sub
+        End If
+        Dim readFILE As New System.IO.StreamReader(filename)
+        readFILE.ReadLine()
+        numGroups = readFILE.ReadLine
+        groupCOUNT = readFILE.ReadLine
+        For m = 0 To 10
+            For t = 0 To 10
+                c_cells(m, t) = New cell
+                c_cells(m, t).col = readFILE.ReadLine
+                c_cells(m, t).groupnum = readFILE.ReadLine
+                c_cells(m, t).groupTot = readFILE.ReadLine
+                For o = 1 To 9
+                    ' Setting the default property toggles the mark at the assigned value.
+                    If readFILE.ReadLine = "True" Then c_cells(m, t)(o) = o
+                Next o
+                c_cells(m, t).row = readFILE.ReadLine
+                c_cells(m, t).val = readFILE.ReadLine
+            Next t
+        Next m
+        readFILE.ReadLine()
+        For m = 0 To 40
+            For t = 0 To 40
+                cells(m, t) = readFILE.ReadLine
+            Next t
+        Next m
+        For m = 1 To 9
+            For t = 1 To 9
+                grid(m, t).val = readFILE.ReadLine
+            Next t
+        Next m
+        readFILE.ReadLine()
+        For m = 1 To groupCOUNT
+            groupTots(m) = readFILE.ReadLine
+            groupSize(m) = readFILE.ReadLine
+        Next m
+        readFILE.Close()
+        generating = False
+        paintCHOICES()
     End Sub
 
     Private Sub hintFlash_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles hintFlash.Tick

@@ -12,6 +12,9 @@ Public Class KILLER_C3
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        f = New Form1
+        f.MdiParent = Me
+        f.Show()
 
     End Sub
 
