@@ -252,6 +252,8 @@ Partial Public Class Form1
         Next m
         If unspecified = True Then
             MsgBox("Not all squares have been used!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Warning!")
+            ' Still in Solver Mode, so the next click on the menu item leaves it.
+            MenuItem12.Checked = True
         Else
 
             solverMODE = False
@@ -342,7 +344,8 @@ Partial Public Class Form1
         Dim filename As String
         filename = Application.StartupPath & "\GRIDS.SDK"
         If Not System.IO.File.Exists(filename) Then
-            gimmeanewgame()
+            ' Solver Mode clears the board after this, so no game is made for it.
+            If Not solverMODE Then gimmeanewgame()
             Exit Sub
         End If
         Dim readFILE As New System.IO.StreamReader(filename)
