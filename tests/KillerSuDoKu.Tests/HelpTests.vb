@@ -98,25 +98,25 @@ Public Class HelpTests
             End Sub)
     End Sub
 
+    Private Shared Sub ClearCandidates()
+        For i = 1 To 9
+            For j = 1 To 9
+                cells(i + 1, j + 23) = ""
+            Next
+        Next
+    End Sub
+
     <Fact>
     Public Sub LoneCandidatesArePlacedOnlyWhenTheyMatchTheAnswer()
         Dim game = StartProgram()
         Run(Sub()
                 game.mnuRESTART_CURRENT.PerformClick()
-                For i = 1 To 9
-                    For j = 1 To 9
-                        cells(i + 1, j + 23) = ""
-                    Next
-                Next
+                ClearCandidates()
                 cells(5, 27) = CStr(Answer(4, 4) Mod 9 + 1)
                 game.PutInKnownValues()
                 Assert.False(putIN)
                 Assert.Equal("", Entry(4, 4))
-                For i = 1 To 9
-                    For j = 1 To 9
-                        cells(i + 1, j + 23) = ""
-                    Next
-                Next
+                ClearCandidates()
                 cells(5, 27) = CStr(Answer(4, 4))
                 Dim moves = moveNUMBER
                 game.PutInKnownValues()
