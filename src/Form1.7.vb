@@ -594,7 +594,7 @@ Replay3:
             ' While generating is set, checkDis places any lone candidate without comparing it to
             ' the saved solution and records no moves; it is cleared again before play.
             generating = True
-            ITSbroken = True
+            ITSbroken = False
             GenerateRandomPuzzle()
             copyUpPuzzle()
             calcGridTotals()
@@ -632,8 +632,8 @@ Replay3:
                 Next
             Next
             ' Accept when the grid is full, since 405 is 9 rows times 45 (1+2+...+9), or when the
-            ' candidate check above passed.
-            If inAll = 405 Or allok Then
+            ' candidate check above passed, and no cage repeats a digit of the answer.
+            If (inAll = 405 Or allok) And Not ITSbroken Then
                 out1 = True
             End If
 
@@ -703,7 +703,7 @@ Replay3:
             generating = False
             BlankSquare()
             generating = True
-            ITSbroken = True
+            ITSbroken = False
             GenerateRandomPuzzle()
             copyUpPuzzle()
             calcGridTotals()
@@ -736,7 +736,7 @@ Replay3:
                     End If
                 Next
             Next
-            If allINroom = 405 Or isOK Then
+            If (allINroom = 405 Or isOK) And Not ITSbroken Then
                 out1 = True
             End If
 
