@@ -147,10 +147,12 @@ Partial Public Class Form1
 
                 ' Right-click on a cell already in a cage asks for that cage's total.
                 If e.Button = Windows.Forms.MouseButtons.Right Then
-                    answer = c_cells(YCLICKED, XCLICKED).val
+                    If c_cells(YCLICKED, XCLICKED).val > 0 Then answer = c_cells(YCLICKED, XCLICKED).val
 
                     If answer > 0 Then
-                        CURRENTGROUPTOT = CInt(InputBox("Enter total for this group", "Enter Sum"))
+                        Dim reply As String = InputBox("Enter total for this group", "Enter Sum")
+                        If Not IsNumeric(reply) Then Exit Sub
+                        CURRENTGROUPTOT = CInt(reply)
 
                     End If
                 Else

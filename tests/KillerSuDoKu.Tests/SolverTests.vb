@@ -10,6 +10,8 @@ Public Class SolverTests
         Run(Sub()
                 Assert.True(solverMODE And INPUTMODE)
                 Assert.All(Squares(Function(i, j) c_cells(i, j).val), Sub(cage) Assert.Equal(-1, cage))
+                ' A right click on a square with no cage yet has no total to ask for.
+                ClickSquare(game, 5, 5, MouseButtons.Right)
                 ClickSquare(game, 5, 5)
                 Assert.Equal(1, c_cells(5, 5).val)
                 ClickSquare(game, 5, 5)
@@ -24,6 +26,12 @@ Public Class SolverTests
                         ClickSquare(game, n \ 9 + 1, n Mod 9 + 1)
                     Next
                 End Sub)
+            If cage = cageIds(0) Then
+                ' An empty answer to the total prompt leaves the cage open.
+                Answers.Enqueue("")
+                Run(Sub() ClickSquare(game, squaresOfCage(0) \ 9 + 1, squaresOfCage(0) Mod 9 + 1, MouseButtons.Right))
+                Assert.Equal(1, Run(Function() numGroups))
+            End If
             Answers.Enqueue(CStr(totals(squaresOfCage(0))))
             Run(Sub() ClickSquare(game, squaresOfCage(0) \ 9 + 1, squaresOfCage(0) Mod 9 + 1, MouseButtons.Right))
             If cage = cageIds(0) Then
