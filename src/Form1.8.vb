@@ -428,7 +428,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub LOADGRID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LOADGRID.Click
-        GETAGRID()
+        If IsNumeric(TextBox1.Text) AndAlso CInt(TextBox1.Text) >= 1 AndAlso CInt(TextBox1.Text) <= nummasques Then GETAGRID()
     End Sub
     Private Sub GETAGRID()
         fixedMasque = True
