@@ -367,7 +367,7 @@ Partial Public Class Form1
 
         ' Within each sum and size, n = 1 is the greatest string and the strings decrease as n
         ' rises. For example, CoMBo(10, 3, n) runs 721, 631, 541, 532. Where a count exceeds 9,
-        ' entries 10 and 11 continue the same order (87651, 87642, 87543 for sum 27, size 5), even
+        ' entries from 10 on continue the same order (87651, 87642, 87543 for sum 27, size 5), even
         ' though they are written out of sequence in the source.
         CoMBo(45, 9, 1) = "987654321"
         CoMBo(44, 8, 1) = "98765432"
@@ -572,6 +572,7 @@ Partial Public Class Form1
         CoMBo(25, 5, 4) = "97531"
         CoMBo(25, 5, 3) = "97621"
         CoMBo(25, 5, 2) = "98431"
+        CoMBo(25, 5, 12) = "76543"
         CoMBo(25, 5, 11) = "86542"
         CoMBo(25, 5, 10) = "87532"
         CoMBo(25, 5, 1) = "98521"
@@ -687,6 +688,7 @@ Partial Public Class Form1
         CoMBo(20, 4, 4) = "9632"
         CoMBo(20, 4, 3) = "9641"
         CoMBo(20, 4, 2) = "9731"
+        CoMBo(20, 4, 12) = "7643"
         CoMBo(20, 4, 11) = "7652"
         CoMBo(20, 4, 10) = "8543"
         CoMBo(20, 4, 1) = "9821"

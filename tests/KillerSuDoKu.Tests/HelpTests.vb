@@ -78,6 +78,17 @@ Public Class HelpTests
     Public Sub CandidatesKeepTheAnswerAndPlacedCageDigitsNarrowThem()
         Dim game = StartProgram()
         Run(Sub()
+                ' Every combination a cage's total and size count is stored, as distinct digits.
+                For total = 3 To 45
+                    For size = 2 To 9
+                        For n = 1 To CoMBos(total, size)
+                            Dim digits = CoMBo(total, size, n) & ""
+                            Assert.Equal(size, digits.Distinct().Count())
+                            Assert.Equal(total, digits.Sum(Function(d) CInt(CStr(d))))
+                        Next
+                    Next
+                Next
+
                 game.mnuRESTART_CURRENT.PerformClick()
                 For i = 1 To 9
                     Enter(game, i, 5, Answer(i, 5) Mod 9 + 1)
