@@ -248,9 +248,9 @@ Partial Public Class Form1
                     CHR = 0
                     bbbbb = 0
                     justincase = 0
-                    ISPOSSIBLE = False
                     For A = 1 To 9
                         FN = False
+                        ISPOSSIBLE = False
                         tab(A) = 0
                         ' A cage already counted in this column is skipped entirely.
                         For C = 1 To CHR

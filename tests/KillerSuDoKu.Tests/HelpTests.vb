@@ -118,6 +118,38 @@ Public Class HelpTests
     End Sub
 
     <Fact>
+    Public Sub ColumnRuleCountsTheCrossingCageAfterAPlacedDigit()
+        ' A game the program made, part played: cage numbers, answer and entries, row by row.
+        Dim cages = {"2 2 2 2 6 6 8 10 10", "12 12 14 14 16 18 8 10 20", "12 22 24 14 16 18 26 26 20",
+                     "28 22 24 30 30 32 32 34 34", "28 36 36 36 31 37 37 37 29", "35 35 33 33 31 31 25 23 29",
+                     "21 27 27 19 17 15 25 23 13", "21 11 9 19 17 15 15 13 13", "11 11 9 7 7 7 3 3 3"}
+        Dim answers = {"631457298", "795268314", "428913567", "547139826", "382746159", "916825473", "263594781", "174682935", "859371642"}
+        Dim entries = {".31.5.298", "...2.831.", ".2.91..67", "...1.9.2.", "3827..15.", "9..8.5.7.", "263.9.7.1", "....82.3.", ".59.71.4."}
+        Dim game = StartProgram()
+        Run(Sub()
+                Array.Clear(groupTots, 0, groupTots.Length)
+                Array.Clear(groupSize, 0, groupSize.Length)
+                For i = 1 To 9
+                    For j = 1 To 9
+                        Dim cage = CInt(cages(i - 1).Split(" "c)(j - 1))
+                        c_cells(i, j).val = cage
+                        cells(i + 13, j + 23) = answers(i - 1)(j - 1)
+                        groupTots(cage) += Answer(i, j)
+                        groupSize(cage) += 1
+                        cells(i + 1, j + 1) = entries(i - 1)(j - 1).ToString().Replace(".", "")
+                    Next
+                Next
+                groupCOUNT = 37
+                ClearCandidates()
+                snapshotCELLS = True
+                game.getOPTIONS()
+                ' Column 5 meets the placed 5 before square (4, 5), whose cage of 4 holds the
+                ' placed 1 in column 4.
+                Assert.Equal("3", Candidates(4, 5))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LoneCandidatesArePlacedOnlyWhenTheyMatchTheAnswer()
         Dim game = StartProgram()
         Run(Sub()
