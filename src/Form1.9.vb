@@ -40,12 +40,11 @@ Partial Public Class Form1
         Dim vpos As Long
         Dim dx As Integer
         Dim PENCILMARKstot As Integer = 81
+        If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         ev.Graphics.Clear(BACKCOL)
         HELP = False
         pe1 = New Pen(Color.Black, txtSIZE)
-        fo1 = New Font("Arial", globalz1.txtSIZE)
-        fo2 = New Font("Arial", minitxtSIZE)
         'LOAD BRUSHES
         br1 = New SolidBrush(Color.Black)
         br2 = New SolidBrush(Color.DarkRed)
@@ -55,6 +54,7 @@ Partial Public Class Form1
         Dim tftransferx As Long
         sf1 = New StringFormat
         sf1.FormatFlags() = StringFormatFlags.NoWrap
+        globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         ev.Graphics.Clear(Color.White)
         ev.Graphics.FillRectangle(brush1, gapey, gapey, 9 * gapey, 9 * gapey)
@@ -79,6 +79,8 @@ Partial Public Class Form1
         minitxtSIZE = 7
         tickness2 = 1
         tickness = 4
+        fo1 = New Font("Arial", globalz1.txtSIZE)
+        fo2 = New Font("Arial", minitxtSIZE)
 
         hspac = 0
         ' dx runs 1 to 10 for the ten lines that bound nine cells. (dx + 2) Mod 3 = 0 for dx = 1,
@@ -330,7 +332,9 @@ Partial Public Class Form1
         minitxtSIZE = minitxtSIZEx
         tickness2 = tickness2x
         tickness = ticknessx
-        MainPuzzle.CreateGraphics.DrawImage(offscreen, 0, 0)
+        Using screen As Graphics = MainPuzzle.CreateGraphics
+            screen.DrawImage(offscreen, 0, 0)
+        End Using
         ' The puzzle always fits on one page.
         ev.HasMorePages = False
 
@@ -356,7 +360,7 @@ Partial Public Class Form1
                 ' Print raises PrintPage, which draws the page through pd_PrintPage.
                 pd.Print()
             Catch ex As Exception
-                MessageBox.Show("An error occurred while printing", ex.ToString())
+                MessageBox.Show(ex.ToString(), "An error occurred while printing")
             End Try
         End If
     End Sub

@@ -1,4 +1,6 @@
+Imports System.Drawing.Printing
 Imports System.IO
+Imports System.Reflection
 
 Public Class PrintTests
     ''' <summary>cups-pdf writes each job into PDF under the user's home from the password file.</summary>
@@ -35,5 +37,20 @@ Public Class PrintTests
             End Sub)
         WaitFor(Function() Pdfs() > printed, 60)
         Assert.Equal(printed + 1, Pdfs())
+
+        ' The page is drawn at its own sizes, whatever the screen size.
+        Dim page = Function() As Byte()
+                       Dim sheet As New Bitmap(850, 1100)
+                       Dim image As New MemoryStream()
+                       Using g = Graphics.FromImage(sheet)
+                           GetType(Form1).GetMethod("pd_PrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(game, {Nothing, New PrintPageEventArgs(g, Rectangle.Empty, Rectangle.Empty, Nothing)})
+                       End Using
+                       sheet.Save(image, Imaging.ImageFormat.Png)
+                       Return image.ToArray()
+                   End Function
+        Run(Sub() game.MenuItem30.PerformClick())
+        Dim small = Run(page)
+        Run(Sub() game.MenuItem32.PerformClick())
+        Assert.Equal(small, Run(page))
     End Sub
 End Class
