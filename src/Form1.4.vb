@@ -55,6 +55,7 @@ Partial Public Class Form1
         Dim rand As Integer
 
 
+        If offscreen IsNot Nothing Then offscreen.Dispose()
         offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         gp = Graphics.FromImage(offscreen)
 
@@ -184,7 +185,10 @@ Partial Public Class Form1
             Next
         Next
 
-        MainPuzzle.CreateGraphics.DrawImage(offscreen, 0, 0)
+        gp.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics
+            screen.DrawImage(offscreen, 0, 0)
+        End Using
         informationBAR.Text = "Squares Left ... " + CStr(id)
 
     End Sub
@@ -212,6 +216,7 @@ Partial Public Class Form1
         Dim rand As Integer
 
 
+        If offscreen IsNot Nothing Then offscreen.Dispose()
         offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         gp = Graphics.FromImage(offscreen)
 
@@ -345,7 +350,10 @@ Partial Public Class Form1
             Next
         Next
 
-        MainPuzzle.CreateGraphics.DrawImage(offscreen, 0, 0)
+        gp.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics
+            screen.DrawImage(offscreen, 0, 0)
+        End Using
         informationBAR.Text = "Squares Left ... " + CStr(id)
 
     End Sub
@@ -375,6 +383,7 @@ Partial Public Class Form1
         Dim sf As New StringFormat()
         sf.FormatFlags = StringFormatFlags.NoClip
 
+        If offscreen IsNot Nothing Then offscreen.Dispose()
         offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         gp = Graphics.FromImage(offscreen)
 
@@ -391,7 +400,10 @@ Partial Public Class Form1
 
         Next
 
-        MainPuzzle.CreateGraphics.DrawImage(offscreen, 0, 0)
+        gp.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics
+            screen.DrawImage(offscreen, 0, 0)
+        End Using
 
         Me.informationBAR.Text = "Generating ... "
         ' Brought to the front so the panel does not cover the message while a puzzle is

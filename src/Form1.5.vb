@@ -26,6 +26,7 @@ Partial Public Class Form1
 
         ' Each call replaces globalz1.offscreen with a new bitmap sized to the panel, so a resized
         ' panel is picked up on the next redraw.
+        If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         g = Graphics.FromImage(globalz1.offscreen)
         g.Clear(globalz1.BACKCOL)
@@ -224,7 +225,10 @@ Partial Public Class Form1
         Next
         ' The board is built off screen and copied to the panel in one DrawImage call, so a
         ' half-drawn board is never shown.
-        MainPuzzle.CreateGraphics().DrawImage(globalz1.offscreen, 0, 0)
+        g.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics()
+            screen.DrawImage(globalz1.offscreen, 0, 0)
+        End Using
         ' Singular wording for exactly one wrong square, plural otherwise, including zero.
         If wrongSquares = 1 Then
             informationBAR.Text = wrongSquares & " Square is wrong!"
@@ -253,6 +257,7 @@ Partial Public Class Form1
         Dim format As New StringFormat()
         format.FormatFlags = StringFormatFlags.NoClip
 
+        If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         g = Graphics.FromImage(globalz1.offscreen)
         g.Clear(globalz1.BACKCOL)
@@ -404,7 +409,10 @@ Partial Public Class Form1
                 End If
             Next
         Next
-        MainPuzzle.CreateGraphics().DrawImage(globalz1.offscreen, 0, 0)
+        g.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics()
+            screen.DrawImage(globalz1.offscreen, 0, 0)
+        End Using
         ' Singular wording for exactly one empty square, plural otherwise.
         If remaining = 1 Then
             informationBAR.Text = remaining & " Square Left!"
@@ -431,6 +439,7 @@ Partial Public Class Form1
         Dim format As New StringFormat()
         format.FormatFlags = StringFormatFlags.NoClip
 
+        If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         g = Graphics.FromImage(globalz1.offscreen)
         g.Clear(globalz1.BACKCOL)
@@ -552,6 +561,9 @@ Partial Public Class Form1
                 End If
             Next
         Next
-        MainPuzzle.CreateGraphics().DrawImage(globalz1.offscreen, 0, 0)
+        g.Dispose()
+        Using screen As Graphics = MainPuzzle.CreateGraphics()
+            screen.DrawImage(globalz1.offscreen, 0, 0)
+        End Using
     End Sub
 End Class

@@ -11,8 +11,11 @@ Public Class HelpTests
                 Enter(game, 1, 1, Answer(1, 1))
                 Enter(game, 2, 1, Answer(2, 1) Mod 9 + 1)
                 Enter(game, 3, 1, Answer(3, 1) Mod 9 + 1)
+                Dim board = offscreen
                 game.MenuItem16.PerformClick()
                 Assert.Equal("2 Squares are wrong!", game.informationBAR.Text)
+                ' The redraw releases the board it replaces.
+                Assert.Throws(Of ArgumentException)(Function() board.Width)
                 Enter(game, 3, 1, 0)
                 game.MenuItem16.PerformClick()
                 Assert.Equal("1 Square is wrong!", game.informationBAR.Text)
