@@ -312,7 +312,7 @@ Replay3:
                 For stRow = 1 To 9
                     If c_cells(stCol, stRow).val = -1 Then
                         groupCOUNT = groupCOUNT + 1
-                        c_cells(lvl1, lvl2).val = groupCOUNT
+                        c_cells(stCol, stRow).val = groupCOUNT
                     End If
                 Next
             Next

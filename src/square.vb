@@ -22,7 +22,6 @@ Public Class square
             ' offset so that point lands on this square's centre and their layout is kept.
             Dim gapee_y As Long = minis(6).Minipic.Top + (minis(6).Minipic.Height / 2)
             Dim gapee_x As Long = minis(3).Minipic.Left - gapee / 2
-            DISPLAYMINIS = False
 
             Dim handi As Integer
 
