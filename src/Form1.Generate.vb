@@ -654,7 +654,7 @@ Replay3:
         paintCHOICES()
     End Sub
 
-    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRESTART_CURRENT.Click
+    Private Sub mnuRESTART_CURRENT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRESTART_CURRENT.Click
         ' Only the player's grid is cleared; the lower copy and the saved solution stay.
         For i = 1 To 9
             For j = 1 To 9
