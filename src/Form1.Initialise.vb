@@ -188,7 +188,7 @@ Partial Public Class Form1
         For i = 0 To 9
             minis(i) = New miniSquare
             minis(i).Minipic = New PictureBox
-            minis(i).val = Str(i)
+            minis(i).val = i
         Next
 
         ' The palette uses the form's own picture boxes. Digit 0 maps to PictureBox10, not

@@ -95,7 +95,7 @@ Partial Public Class Form1
                             For B = 1 To Len(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C))
                                 For A = 1 To 9
                                     If groupUsedNumbers(GROUPNO, A) Then
-                                        If CInt(Mid(CInt(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C)), B, 1)) = A Then CHR = CHR + 1
+                                        If CInt(Mid(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C), B, 1)) = A Then CHR = CHR + 1
                                     End If
                                 Next A
                             Next B
@@ -103,14 +103,14 @@ Partial Public Class Form1
                             ' combination, provided a combination lists each digit once.
                             If CHR = ConX Then
                                 For A = 1 To Len(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C))
-                                    If groupUsedNumbers(GROUPNO, CInt(Mid(CInt(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C)), A, 1))) = False Then POSSIBLES(GROUPNO, CInt(Mid(CInt(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C)), A, 1))) = True
+                                    If groupUsedNumbers(GROUPNO, CInt(Mid(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C), A, 1))) = False Then POSSIBLES(GROUPNO, CInt(Mid(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C), A, 1))) = True
                                 Next A
                             End If
                         Next C
                     Else
                         For C = 1 To CoMBos(groupTots(GROUPNO), groupSize(GROUPNO))
                             For B = 1 To Len(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C))
-                                POSSIBLES(GROUPNO, CInt(Mid(CInt(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C)), B, 1))) = True
+                                POSSIBLES(GROUPNO, CInt(Mid(CoMBo(groupTots(GROUPNO), groupSize(GROUPNO), C), B, 1))) = True
                             Next B
                         Next C
                     End If

@@ -53,7 +53,7 @@ Partial Public Class Form1
         Dim brush1 As New SolidBrush(Color.White)
         Dim tftransferx As Long
         sf1 = New StringFormat
-        sf1.FormatFlags() = StringFormatFlags.NoWrap
+        sf1.FormatFlags = StringFormatFlags.NoWrap
         globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         ev.Graphics.Clear(Color.White)
@@ -85,7 +85,7 @@ Partial Public Class Form1
         hspac = 0
         ' dx runs 1 to 10 for the ten lines that bound nine cells. (dx + 2) Mod 3 = 0 for dx = 1,
         ' 4, 7 and 10, so every third line is heavy and marks the 3x3 boxes.
-        For dx = 1 + 0 To 1 + 9
+        For dx = 1 To 10
             hspac = hspac + gapey
             pe1 = New Pen(Color.Gray, 1)
             If ((dx + 2) Mod 3) = 0 Then
@@ -98,7 +98,7 @@ Partial Public Class Form1
         ' Redraw only the heavy lines so that gray lines drawn later in the first pass cannot
         ' cover them where they cross.
         hspac = 0
-        For dx = 1 + 0 To 1 + 9
+        For dx = 1 To 10
             hspac = hspac + gapey
             If ((dx + 2) Mod 3) = 0 Then
                 pe1 = New Pen(Color.Black, 2)
@@ -116,7 +116,7 @@ Partial Public Class Form1
 
         vpos = 0
 
-        For dx = 1 + 0 To 1 + 9
+        For dx = 1 To 10
 
             vpos = vpos + celly
             pe1 = New Pen(Color.Gray, 1)
@@ -128,7 +128,7 @@ Partial Public Class Form1
             ev.Graphics.DrawLine(pe1, 150 + celly, 700 + vpos, 150 + (celly * 10), 700 + vpos)
         Next
         vpos = 0
-        For dx = 1 + 0 To 1 + 9
+        For dx = 1 To 10
 
             vpos = vpos + celly
             If ((dx + 2) Mod 3) = 0 Then
@@ -218,7 +218,7 @@ Partial Public Class Form1
                 ' Cage outlines are dashed DarkRed, inset by tickness (4) from each cell edge that
                 ' borders a different cage.
                 pe1 = New Pen(Color.DarkRed, tickness2)
-                pe1.DashStyle() = DashStyle.Dash
+                pe1.DashStyle = DashStyle.Dash
 
                 ' VB's Or evaluates both sides, so c_cells(j, i - 1) is read even when i = 1. The
                 ' same goes for j - 1, i + 1 and j + 1 below, so c_cells must accept indexes 0 and

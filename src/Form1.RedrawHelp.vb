@@ -246,8 +246,8 @@ Partial Public Class Form1
         Dim done As Boolean = False
         Dim remaining As Integer = 81
         Dim pensolutions As New Pen(Color.Black, 4)
-        Dim fontway As New Font("Arial", CSng(globalz1.txtSIZE))
-        Dim minifont As New Font("Arial", CSng(globalz1.minitxtSIZE))
+        Dim fontway As New Font("Arial", globalz1.txtSIZE)
+        Dim minifont As New Font("Arial", globalz1.minitxtSIZE)
         Dim hard As New SolidBrush(Color.Black)
         Dim brushGroupTotals As New SolidBrush(Color.DarkRed)
         Dim brushsolutions As New SolidBrush(Color.Green)
@@ -364,7 +364,7 @@ Partial Public Class Form1
                             x12 = offsetx + globalz1.gapey + globalz1.tickness
                         End If
                     End If
-                    g.DrawLine(drawpentic, CSng(x11), CSng(y11 + globalz1.gapey), CSng(x12), CSng(y12))
+                    g.DrawLine(drawpentic, x11, y11 + globalz1.gapey, x12, y12)
                 End If
 
                 If hor = 1 Or val <> globalz1.c_cells(hor - 1, ver).val Then
@@ -430,8 +430,8 @@ Partial Public Class Form1
         Dim hard As New SolidBrush(Color.Black)
         Dim brushGroupTotals As New SolidBrush(Color.DarkRed)
         Dim brushsolutions As New SolidBrush(Color.Green)
-        Dim fontway As New Font("Arial", CSng(globalz1.txtSIZE))
-        Dim minifont As New Font("Arial", CSng(globalz1.minitxtSIZE))
+        Dim fontway As New Font("Arial", globalz1.txtSIZE)
+        Dim minifont As New Font("Arial", globalz1.minitxtSIZE)
         Dim val As Integer
         Dim g As Graphics
         Dim PAINTGRIDLINES As New SolidBrush(Color.White)
