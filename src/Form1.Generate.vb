@@ -93,7 +93,6 @@ Replay4:
         If outfor < 0 Then
             outfor = k
             cells(15, 32) = outfor
-            k = 100
         End If
     End Sub
     Private Sub MakeTough(ByVal i As Integer)
@@ -174,11 +173,7 @@ Replay3:
         For i = 1 To 8
             k = Rnd() * Len(strAllNumbers) + 0.5
             cells(i + 13, i + 1) = Mid$(strAllNumbers, k, 1)
-            If Len(strAllNumbers) - k = 0 Then
-                strAllNumbers = Mid$(strAllNumbers, 1, k - 1) & Mid$(strAllNumbers, k + 1)
-            Else
-                strAllNumbers = Mid$(strAllNumbers, 1, k - 1) & Mid$(strAllNumbers, k + 1)
-            End If
+            strAllNumbers = Mid$(strAllNumbers, 1, k - 1) & Mid$(strAllNumbers, k + 1)
 
         Next i
 
@@ -224,7 +219,6 @@ Replay3:
         Dim i, j, k, skillLvl1 As Integer
         Dim stRow, stCol As Integer
         Dim usedOne As Boolean
-        Dim lvl1, lvl2 As Integer
 
         Randomize(Now.Millisecond * Now.Second * Now.Minute)
 
@@ -586,7 +580,6 @@ Replay3:
 
             c1 = Rnd() * 10
             lblEnterNumbers.Visible = False
-            lblEnterNumbers.Visible = False
             MenuItem12.Text = "Solver Mode"
             Button3.Visible = True
             generating = False
@@ -600,7 +593,6 @@ Replay3:
             calcGridTotals()
             clearForStart()
             generating = False
-            Dim helppp As Integer = 0
             Dim nFilled As Boolean = False
             Dim fillednumberString As String = ""
             CheckSolveability()
@@ -623,7 +615,6 @@ Replay3:
                                 c2 = 10
                             End If
                         Else
-                            helppp = 1
                             fillednumberString = cells(c1 + 1, c2 + 23)
                             nFilled = True
                             allok = True
@@ -688,15 +679,12 @@ Replay3:
         fixedMasque = True
 
         out1 = False
-        TextBox1.Text = "REDO"
         INPUTMODE = False
         solverMODE = False
-        fixedMasque = True
         paintCHOICES()
         While out1 = False
 
             c1 = Rnd() * 10
-            lblEnterNumbers.Visible = False
             lblEnterNumbers.Visible = False
             MenuItem12.Text = "Solver Mode"
             Button3.Visible = True

@@ -11,7 +11,7 @@ Partial Public Class Form1
     End Sub
 
     Public Sub initialiseSquare()
-        Dim increment As Integer = increment + 2
+        Dim increment As Integer = 2
         Dim increment2 As Integer = 2
         Dim i As Integer
         Dim j As Integer

@@ -299,7 +299,6 @@ Partial Public Class Form1
     ''' </summary>
     Sub savemyoldgame()
         If INPUTMODE = False And solverMODE = False Then
-            Dim closeFile As Boolean = True
             Dim filename As String
             filename = Application.StartupPath & "\GRIDS.SDK"
             Dim writeFILE As New System.IO.StreamWriter(filename)
@@ -405,7 +404,6 @@ Partial Public Class Form1
     ''' the new index so LOADGRID picks it up.
     ''' </summary>
     Sub saveGRIDtoFILE()
-        Dim closeFile As Boolean = True
         Dim file As String
         file = Application.StartupPath & "\MASQUES.SDK"
         Dim writeFILE As New System.IO.StreamWriter(file)

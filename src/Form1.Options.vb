@@ -233,8 +233,6 @@ Partial Public Class Form1
                             POSSIBLE_BRANCH(A, MASTERMY, 45 - bbbbb) = True
                             If (groupTots(c_cells(A, MASTERMY).val) - (45 - bbbbb) > 0) And (groupTots(c_cells(A, MASTERMY).val) - (45 - bbbbb) < 10) Then
                                 POSSIBLE_BRANCH(A + CHRF, MASTERMY, groupTots(c_cells(A, MASTERMY).val) - (45 - bbbbb)) = True
-                            Else
-                                bbbbb = bbbbb
                             End If
                         End If
                         justincase = 9
@@ -345,7 +343,6 @@ Partial Public Class Form1
                         End If
                     End If
                 Next B
-                MASTERMY = 0
                 MASTERMY = 0
                 ' Box pass of the 45 rule, skipped when skillLVL shows 8. B and A step through the
                 ' top-left corners of the nine boxes. C runs over rows and CHRF over columns.

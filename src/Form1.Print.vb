@@ -28,7 +28,6 @@ Partial Public Class Form1
         Dim sf1 As StringFormat
         Dim celly As Long
         Dim dothecellTOT As Integer
-        Dim HELP As Boolean
         Dim s2 As String
         Dim i As Integer
         Dim j As Integer
@@ -36,14 +35,10 @@ Partial Public Class Form1
         Dim col1 As Integer
         Dim row1 As Integer
         Dim ABC As Long
-        Dim cellav As Long
         Dim vpos As Long
         Dim dx As Integer
-        Dim PENCILMARKstot As Integer = 81
         If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
-        ev.Graphics.Clear(BACKCOL)
-        HELP = False
         pe1 = New Pen(Color.Black, txtSIZE)
         'LOAD BRUSHES
         br1 = New SolidBrush(Color.Black)
@@ -54,8 +49,6 @@ Partial Public Class Form1
         Dim tftransferx As Long
         sf1 = New StringFormat
         sf1.FormatFlags = StringFormatFlags.NoWrap
-        globalz1.offscreen.Dispose()
-        globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         ev.Graphics.Clear(Color.White)
         ev.Graphics.FillRectangle(brush1, gapey, gapey, 9 * gapey, 9 * gapey)
 
@@ -111,8 +104,6 @@ Partial Public Class Form1
         ' Reference grid cells are half size: celly = 25, so the grid spans x 175 to 400 and y 725
         ' to 950.
         celly = gapey / 2
-
-        cellav = hspac
 
         vpos = 0
 
@@ -190,9 +181,6 @@ Partial Public Class Form1
                     Next
                 Else
 
-
-                    PENCILMARKstot = PENCILMARKstot - 1
-
                     ev.Graphics.DrawString(s2, fo1, br1, col1 + txtXoffset, txtyoffset + row1, sf1)
 
                     ' A filled cell has its pencil marks cleared in grid, so printing also changes
@@ -206,7 +194,6 @@ Partial Public Class Form1
                 ' The c_cells value indexes groupTots. Neighbours with equal values are in the
                 ' same cage, and 0 draws no total.
                 dothecellTOT = c_cells(j, i).val
-                s2 = cells(1 + j, 1 + i + 22)
 
                 If dothecellTOT > 0 Then
                     If grouptotsdisplayed(c_cells(j, i).val) = False Then
@@ -367,8 +354,7 @@ Partial Public Class Form1
 
     Private Sub MenuItem38_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         '--------------Printer Setup ------------------------------
-        Dim dr As DialogResult
-        dr = PrintDialog1.ShowDialog()
+        PrintDialog1.ShowDialog()
         '---------------------------------------------------------
     End Sub
 
@@ -385,9 +371,7 @@ Partial Public Class Form1
         ComboBox1.Items.Clear()
         ComboBox1.Items.Add("None")
         For x = 0 To PrinterSettings.InstalledPrinters.Count - 1
-            Dim pkInstalledPrinters As String
-            pkInstalledPrinters = PrinterSettings.InstalledPrinters.Item(x)
-            ComboBox1.Items.Add(pkInstalledPrinters)
+            ComboBox1.Items.Add(PrinterSettings.InstalledPrinters.Item(x))
         Next
         ComboBox1.Text = PRINTERNAMESELECTED
     End Sub

@@ -46,7 +46,7 @@ Partial Public Class Form1
 
         Dim i As Integer, j As Integer, id As Integer = 81
 
-        Dim num As Integer, strng As String, midnight As Boolean = False
+        Dim num As Integer, strng As String
         Dim gp As Graphics, backpen2 As New Pen(Color.Black, txtSIZE)
 
         Dim cell_font As New Font("Arial", txtSIZE), mtxt_font As New Font("Arial", minitxtSIZE), backbrush As New SolidBrush(Color.Black), grpbrush As New SolidBrush(Color.DarkRed), pencilbrush As New SolidBrush(Color.Green), cellbrush As New SolidBrush(Color.White)
@@ -97,7 +97,6 @@ Partial Public Class Form1
                 Next
 
                 num = c_cells(i, j).val
-                strng = cells(i + 1, j + 23)
                 ' A value of 0 gets no total. Any positive value must be no greater than
                 ' groupCOUNT to index grouptotsdisplayed.
                 If num > 0 Then
@@ -203,7 +202,7 @@ Partial Public Class Form1
 
         Dim i As Integer, j As Integer, id As Integer = 81
 
-        Dim num As Integer, strng As String, midnight As Boolean = False
+        Dim num As Integer, strng As String
         Dim gp As Graphics, backpen2 As New Pen(Color.Black, txtSIZE)
         ' New Font throws on a size of 0. The product catches either size being zero, and goMEDIUM
         ' runs before the fonts are built.
@@ -272,7 +271,6 @@ Partial Public Class Form1
                 End If
 
                 num = c_cells(i, j).val
-                strng = cells(i + 1, j + 23)
 
                 If num > 0 Then
 
@@ -373,10 +371,8 @@ Partial Public Class Form1
             MainPuzzle.Visible = True
         End If
 
-        Dim i As Integer, j As Integer, id As Integer = 81
+        Dim i As Integer
 
-
-        Dim midnight As Boolean = False
         Dim gp As Graphics, backpen2 As New Pen(Color.Black, txtSIZE)
 
         Dim cell_font As New Font("Arial", txtSIZE), mtxt_font As New Font("Arial", minitxtSIZE), backbrush As New SolidBrush(Color.Black), grpbrush As New SolidBrush(Color.DarkRed), pencilbrush As New SolidBrush(Color.Green), cellbrush As New SolidBrush(Color.White)

@@ -8,7 +8,6 @@ Partial Public Class Form1
     ''' </summary>
     Sub RedrawWHEREWRONG()
         Dim wrongSquares As Integer = 0
-        Dim done As Boolean = False
         Dim pensolutions As New Pen(Color.Black, globalz1.txtSIZE)
         Dim pencilAS As New Pen(Color.Red, 4)
         Dim PAINTGRIDLINES As New SolidBrush(Color.White)
@@ -118,7 +117,6 @@ Partial Public Class Form1
                 End If
 
                 val = globalz1.c_cells(hor, ver).val
-                solution = globalz1.cells(hor + 1, ver + 23)
                 ' Only cells with val above 0 belong to a cage. The scan runs row by row from the
                 ' top left, so each cage's total is drawn once, in the top-left corner of its
                 ' first cell in that order. grouptotsdisplayed, reset above for 1 to groupCOUNT,
@@ -243,7 +241,6 @@ Partial Public Class Form1
     ''' above zero.
     ''' </summary>
     Sub RedrawPOSSIBILITIES()
-        Dim done As Boolean = False
         Dim remaining As Integer = 81
         Dim pensolutions As New Pen(Color.Black, 4)
         Dim fontway As New Font("Arial", globalz1.txtSIZE)
@@ -318,7 +315,6 @@ Partial Public Class Form1
                 End If
 
                 val = globalz1.c_cells(hor, ver).val
-                solution = globalz1.cells(hor + 1, ver + 23)
                 If val > 0 AndAlso globalz1.grouptotsdisplayed(globalz1.c_cells(hor, ver).val) = False Then
                     g.DrawString(globalz1.groupTots(globalz1.c_cells(hor, ver).val), minifont, brushGroupTotals, offsetx + globalz1.tickness, offsety + globalz1.tickness, format)
                     globalz1.grouptotsdisplayed(globalz1.c_cells(hor, ver).val) = True
@@ -425,7 +421,6 @@ Partial Public Class Form1
     ''' and totals. The information bar is left unchanged. txtSIZE must already be above zero.
     ''' </summary>
     Sub RedrawSolution()
-        Dim done As Boolean = False
         Dim pensolutions As New Pen(Color.Black, 4)
         Dim hard As New SolidBrush(Color.Black)
         Dim brushGroupTotals As New SolidBrush(Color.DarkRed)
@@ -453,8 +448,6 @@ Partial Public Class Form1
             End If
             g.DrawLine(pensolutions, globalz1.hspac, globalz1.gapey, globalz1.hspac, globalz1.gapey * 10)
             g.DrawLine(pensolutions, globalz1.gapey, globalz1.hspac, globalz1.gapey * 10, globalz1.hspac)
-            g.DrawLine(pensolutions, globalz1.hspac, globalz1.gapey, globalz1.hspac, globalz1.gapey * 10)
-            g.DrawLine(pensolutions, globalz1.gapey, globalz1.hspac, globalz1.gapey * 10, globalz1.hspac)
         Next
 
         format.FormatFlags = StringFormatFlags.NoClip
@@ -470,7 +463,6 @@ Partial Public Class Form1
                 Dim solution As String = globalz1.cells(hor + 13, ver + 23)
                 g.DrawString(solution, fontway, hard, offsetx + globalz1.txtXoffset, offsety + globalz1.txtyoffset, format)
                 val = globalz1.c_cells(hor, ver).val
-                solution = globalz1.cells(hor + 1, ver + 23)
                 If val > 0 AndAlso globalz1.grouptotsdisplayed(globalz1.c_cells(hor, ver).val) = False Then
                     g.DrawString(globalz1.groupTots(globalz1.c_cells(hor, ver).val), minifont, brushGroupTotals, offsetx + globalz1.tickness, offsety + globalz1.tickness, format)
                     globalz1.grouptotsdisplayed(globalz1.c_cells(hor, ver).val) = True
