@@ -144,10 +144,10 @@ Replay4:
 
         numsolns = 1
 
-        ' After 15 calls on one layout (the counter passes 14), a random layout index from 1 to
-        ' nummasques is written to TextBox1 before GETAGRID is called.
+        ' After 15 calls on one layout (the counter passes retrycount, 14), a random layout index
+        ' from 1 to nummasques is written to TextBox1 before GETAGRID is called.
         goesThisMasque = goesThisMasque + 1
-        If goesThisMasque > 14 Then
+        If goesThisMasque > retrycount Then
             TextBox1.Text = Int(Rnd() * nummasques + 1)
             GETAGRID()
             TextBox1.Text = "[" & TextBox1.Text & "]"
