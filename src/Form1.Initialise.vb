@@ -21,9 +21,9 @@ Partial Public Class Form1
         ' Stops the splash timer so its Tick cannot run while the message boxes below are open and
         ' the board is only partly built; it is re-enabled at the end only when solverMODE is
         ' False.
-        Splashclock.Enabled = False
-        informationbar.Visible = True
-        informationbar.BackColor = BACKCOL
+        splashCLOCK.Enabled = False
+        informationBAR.Visible = True
+        informationBAR.BackColor = BACKCOL
 
         ' Every slot in the 0..10 by 0..10 range gets a fresh cell with val -1 before anything
         ' else in this routine runs.
@@ -897,7 +897,7 @@ Partial Public Class Form1
         ' When solverMODE is False, starting is forced to True and the splash countdown restarts
         ' from 10, whichever branch ran above.
         If solverMODE = False Then
-            Splashclock.Enabled = True
+            splashCLOCK.Enabled = True
             starting = True
             startingcount = 10
         End If

@@ -248,9 +248,9 @@ Partial Public Class Form1
     Sub exitsolvermode()
         Dim unspecified As Boolean = False
         For m = 1 To 9
-            For N = 1 To 9
-                If c_cells(m, N).val <= 0 Then unspecified = True
-            Next N
+            For n = 1 To 9
+                If c_cells(m, n).val <= 0 Then unspecified = True
+            Next n
         Next m
         If unspecified = True Then
             MsgBox("Not all squares have been used!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Warning!")
@@ -460,7 +460,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub UNDO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If moveNUMBER > 0 Then
-            cells(moveNumberX(moveNUMBER), moveNumberY(moveNUMBER)) = moveORIGINAL(moveNUMBER)
+            cells(moveNumberX(moveNUMBER), moveNumberY(moveNUMBER)) = moveOriginal(moveNUMBER)
             moveNUMBER = moveNUMBER - 1
             getOPTIONS()
             paintCHOICES()
@@ -507,7 +507,7 @@ Partial Public Class Form1
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         If moveNUMBER > 0 Then
-            cells(moveNumberX(moveNUMBER), moveNumberY(moveNUMBER)) = moveORIGINAL(moveNUMBER)
+            cells(moveNumberX(moveNUMBER), moveNumberY(moveNUMBER)) = moveOriginal(moveNUMBER)
             moveNUMBER = moveNUMBER - 1
             getOPTIONS()
             paintCHOICES()

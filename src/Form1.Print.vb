@@ -137,7 +137,7 @@ Partial Public Class Form1
             grouptotsdisplayed(yy) = False
         Next
 
-        If REGISTERED Then
+        If registered Then
             ev.Graphics.DrawString("(C) Grid Games       www.gridgames.example", fo2, br4, 10, 10, sf1)
         Else
             ev.Graphics.DrawString("(C) Grid Games  www.gridgames.example      UNREGISTERED VERSION     ***  PLEASE REGISTER!  *** ", fo2, br4, 30, 30, sf1)
