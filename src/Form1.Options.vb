@@ -13,7 +13,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub getOPTIONS()
         Dim val As Integer
-        Dim AAA As String
+        Dim subset As String
         Dim A As Integer
         ' POSSIBLES(cage, digit) is True when the digit occurs in at least one combination that
         ' still fits the cage. It has 81 rows because a grid cannot hold more than 81 cages.
@@ -21,15 +21,15 @@ Partial Public Class Form1
         Dim B, C, a1, a2, jj As Integer
         Dim MASTERMY As Integer
         Dim tab(9) As Integer
-        Dim POSSIBLE(9) As Boolean
-        Dim possibleB(9) As Boolean
-        Dim possiblebox(9) As Boolean
+        Dim possibleInCol(9) As Boolean
+        Dim possibleInRow(9) As Boolean
+        Dim possibleInBox(9) As Boolean
         Dim TOTS(9), NEXTTOTS(9), NEXTNEXTTOTS(9) As Integer
         Dim TALLY As Integer
-        Dim massie As Boolean
+        Dim hasPlaced As Boolean
         Dim GROUPNO As Integer
         Dim ConX As Integer
-        Dim justincase As Integer
+        Dim crossings As Integer
         Dim aaaaa, CHR, CHRF, bbbbb As Integer
         Dim LOGIC As Integer
         Dim EE, CPT3, c1, c2 As Integer
@@ -37,7 +37,7 @@ Partial Public Class Form1
         Dim ccc, eee As Integer
         Dim ddd As String
         Dim TEMPSTR As String
-        Dim UVW, XYZ, UVWX As Integer
+        Dim cellRow, boxRow, cellCol As Integer
         ' POSSIBLE_BRANCH(row, col, digit) starts all True. The 45-rule passes narrow a cell to
         ' one digit by clearing the others.
         Dim POSSIBLE_BRANCH(10, 10, 10) As Boolean
@@ -45,7 +45,7 @@ Partial Public Class Form1
         ' ones when snapshotCELLS is set. The final candidates are intersected with it.
         Dim snapCELLS(10, 10) As String
         Dim POSSIBLEFINAL() As Boolean
-        Dim MMM As Integer
+        Dim boxCol As Integer
         If INPUTMODE = False Then
             For A = 1 To 9
                 For B = 1 To 9
@@ -76,16 +76,16 @@ Partial Public Class Form1
                         snapCELLS(A, B) = cells(A + 1, B + 23)
                     Next
                 Next
-                massie = False
+                hasPlaced = False
                 For GROUPNO = 1 To groupCOUNT
                     ConX = 0
-                    massie = False
+                    hasPlaced = False
                     For A = 1 To 9
-                        ' ConX counts the digits already placed in the cage, and massie records
+                        ' ConX counts the digits already placed in the cage, and hasPlaced records
                         ' whether there are any.
-                        If groupUsedNumbers(GROUPNO, A) Then massie = True : ConX = ConX + 1
+                        If groupUsedNumbers(GROUPNO, A) Then hasPlaced = True : ConX = ConX + 1
                     Next
-                    If massie Then
+                    If hasPlaced Then
                         ' Only combinations holding every placed digit are kept, and only their
                         ' unplaced digits become possible. Example: if the combination strings for
                         ' total 10 in two cells are 19, 28, 37 and 46 and a 3 is placed, ConX is
@@ -124,7 +124,7 @@ Partial Public Class Form1
                     MASTERMY = 0
                     CHR = 0
                     bbbbb = 0
-                    justincase = 0
+                    crossings = 0
                     ConX = 0
                     For B = 1 To 9
                         FN = False
@@ -143,12 +143,12 @@ Partial Public Class Form1
                             ' Edge rows can only cross one way: row 1 downward, row 9 upward. CHRF
                             ' records the direction to the partner cell, +1 below and -1 above.
                             If A = 1 AndAlso c_cells(A, B).val = c_cells(A + 1, B).val AndAlso checksize(A + 1, B) Then
-                                justincase = justincase + 1
+                                crossings = crossings + 1
                                 MASTERMY = B
                                 FN = True : CHRF = 1
                             End If
                             If A = 9 AndAlso c_cells(A, B).val = c_cells(A - 1, B).val AndAlso checksize(A - 1, B) Then
-                                justincase = justincase + 1
+                                crossings = crossings + 1
                                 MASTERMY = B : CHRF = -1
                                 FN = True
                             End If
@@ -168,7 +168,7 @@ Partial Public Class Form1
                                     EE = 0
                                 End If
                                 If aaaaa Or EE Then
-                                    justincase = justincase + 1
+                                    crossings = crossings + 1
                                     MASTERMY = B
                                     FN = True
                                     If c_cells(A, B).val = c_cells(A + 1, B).val Then CHRF = 1
@@ -198,12 +198,12 @@ Partial Public Class Form1
                         End If
                         ' More than one crossing cell leaves too many unknowns, so pushing B past
                         ' 9 ends the row scan.
-                        If justincase > 1 Then B = 99
+                        If crossings > 1 Then B = 99
                     Next B
                     ' A total 1..9 over 45 means the excess is the partner digit outside the row,
                     ' and the row cell gets the cage total minus it. Example: bbbbb 51 with a cage
                     ' total of 13 gives 6 outside and 7 inside.
-                    If justincase = 1 And bbbbb > 45 And bbbbb < 55 Then
+                    If crossings = 1 And bbbbb > 45 And bbbbb < 55 Then
                         ' Both range checks keep the derived digit within 1..9, so it indexes a
                         ' real digit slot.
                         If (groupTots(c_cells(A, MASTERMY).val) - (bbbbb - 45)) > 0 Then
@@ -215,17 +215,17 @@ Partial Public Class Form1
                                 POSSIBLE_BRANCH(A + CHRF, MASTERMY, bbbbb - 45) = True
                                 POSSIBLE_BRANCH(A, MASTERMY, groupTots(c_cells(A, MASTERMY).val) - (bbbbb - 45)) = True
                             End If
-                            ' Setting justincase to 9 marks the row as handled, so the shortfall
+                            ' Setting crossings to 9 marks the row as handled, so the shortfall
                             ' test below cannot also fire.
-                            justincase = 9
+                            crossings = 9
                         Else
-                            justincase = 9
+                            crossings = 9
                         End If
                     End If
                     ' A total 1..9 short of 45 is the digit of the row cell whose cage was left
                     ' out. It is applied only for two-cell cages. Example: bbbbb 40 narrows the
                     ' cell to 5.
-                    If justincase = 1 And bbbbb > 35 And bbbbb < 45 Then
+                    If crossings = 1 And bbbbb > 35 And bbbbb < 45 Then
                         If groupSize(c_cells(A, MASTERMY).val) = 2 Then
                             For TALLY = 1 To 9
                                 POSSIBLE_BRANCH(A, MASTERMY, TALLY) = False
@@ -235,7 +235,7 @@ Partial Public Class Form1
                                 POSSIBLE_BRANCH(A + CHRF, MASTERMY, groupTots(c_cells(A, MASTERMY).val) - (45 - bbbbb)) = True
                             End If
                         End If
-                        justincase = 9
+                        crossings = 9
                     End If
                 Next A
                 CHRF = 0
@@ -245,7 +245,7 @@ Partial Public Class Form1
                     MASTERMY = 0
                     CHR = 0
                     bbbbb = 0
-                    justincase = 0
+                    crossings = 0
                     For A = 1 To 9
                         FN = False
                         ISPOSSIBLE = False
@@ -268,13 +268,13 @@ Partial Public Class Form1
                                 End If
                             Else
                                 If B = 1 AndAlso c_cells(A, B).val = c_cells(A, B + 1).val AndAlso checksize(A, B + 1) Then
-                                    justincase = justincase + 1
+                                    crossings = crossings + 1
                                     MASTERMY = A
                                     FN = True
                                     CHRF = 1
                                 End If
                                 If B = 9 AndAlso c_cells(A, B).val = c_cells(A, B - 1).val AndAlso checksize(A, B - 1) Then
-                                    justincase = justincase + 1
+                                    crossings = crossings + 1
                                     MASTERMY = A
                                     CHRF = -1
                                     FN = True
@@ -291,7 +291,7 @@ Partial Public Class Form1
                                         EE = 0
                                     End If
                                     If aaaaa Or EE Then
-                                        justincase = justincase + 1
+                                        crossings = crossings + 1
                                         MASTERMY = A
                                         FN = True
                                         If c_cells(A, B).val = c_cells(A, B - 1).val Then CHRF = -1
@@ -312,11 +312,11 @@ Partial Public Class Form1
                             End If
                         End If
                         ' Same early exit as the row pass once two cells cross.
-                        If justincase > 1 Then A = 99
+                        If crossings > 1 Then A = 99
                     Next A
                     ' An excess over 45 is applied only to two-cell cages. The neighbouring column
                     ' gets the excess, and this cell gets the cage total minus it.
-                    If justincase = 1 And bbbbb > 45 And bbbbb < 55 Then
+                    If crossings = 1 And bbbbb > 45 And bbbbb < 55 Then
                         If (groupTots(c_cells(MASTERMY, B).val) - bbbbb + 45) > 0 Then
                             If (groupTots(c_cells(MASTERMY, B).val) - bbbbb + 45) < 10 Then
                                 If groupSize(c_cells(MASTERMY, B).val) = 2 Then
@@ -327,19 +327,19 @@ Partial Public Class Form1
                                     POSSIBLE_BRANCH(MASTERMY, B + CHRF, bbbbb - 45) = True
                                     POSSIBLE_BRANCH(MASTERMY, B, groupTots(c_cells(MASTERMY, B).val) - bbbbb + 45) = True
                                 End If
-                                justincase = 9
+                                crossings = 9
                             End If
                         End If
                     End If
                     ' A shortfall narrows the crossing cell itself to 45 minus bbbbb, again only
                     ' for two-cell cages.
-                    If justincase = 1 And bbbbb > 35 And bbbbb < 45 Then
+                    If crossings = 1 And bbbbb > 35 And bbbbb < 45 Then
                         If groupSize(c_cells(MASTERMY, B).val) = 2 Then
                             For TALLY = 1 To 9
                                 POSSIBLE_BRANCH(MASTERMY, B, TALLY) = False
                             Next
                             POSSIBLE_BRANCH(MASTERMY, B, 45 - bbbbb) = True
-                            justincase = 9
+                            crossings = 9
                         End If
                     End If
                 Next B
@@ -352,7 +352,7 @@ Partial Public Class Form1
                             ConX = 0
                             aaaaa = 0
                             bbbbb = 0
-                            justincase = 0
+                            crossings = 0
                             CHR = 0
                             For TALLY = 1 To 9
                                 tab(TALLY) = 0
@@ -365,7 +365,7 @@ Partial Public Class Form1
                                     ' the left column leftward. MASTERMY and c1 hold the row and
                                     ' column step to the cell outside.
                                     If C = B + 2 AndAlso C < 9 AndAlso c_cells(C, CHRF).val = c_cells(C + 1, CHRF).val AndAlso checksize(C + 1, CHRF) Then
-                                        justincase = justincase + 1
+                                        crossings = crossings + 1
                                         ConX = C
                                         aaaaa = CHRF
                                         MASTERMY = 1
@@ -373,7 +373,7 @@ Partial Public Class Form1
                                         FN = True
                                     End If
                                     If C = B AndAlso C > 1 AndAlso c_cells(C, CHRF).val = c_cells(C - 1, CHRF).val AndAlso checksize(C - 1, CHRF) Then
-                                        justincase = justincase + 1
+                                        crossings = crossings + 1
                                         ConX = C
                                         aaaaa = CHRF
                                         MASTERMY = -1
@@ -381,7 +381,7 @@ Partial Public Class Form1
                                         FN = True
                                     End If
                                     If CHRF = A + 2 AndAlso CHRF < 9 AndAlso c_cells(C, CHRF).val = c_cells(C, CHRF + 1).val AndAlso checksize(C, CHRF + 1) Then
-                                        justincase = justincase + 1
+                                        crossings = crossings + 1
                                         ConX = C
                                         aaaaa = CHRF
                                         MASTERMY = 0
@@ -389,7 +389,7 @@ Partial Public Class Form1
                                         FN = True
                                     End If
                                     If CHRF = A AndAlso CHRF > 1 AndAlso c_cells(C, CHRF).val = c_cells(C, CHRF - 1).val AndAlso checksize(C, CHRF - 1) Then
-                                        justincase = justincase + 1
+                                        crossings = crossings + 1
                                         ConX = C
                                         aaaaa = CHRF
                                         MASTERMY = 0
@@ -404,89 +404,89 @@ Partial Public Class Form1
                                         Next
                                         If FN = False Then CHR = CHR + 1 : tab(CHR) = c_cells(C, CHRF).val : bbbbb = bbbbb + groupTots(c_cells(C, CHRF).val)
                                     End If
-                                    If justincase > 1 Then CHRF = 99
+                                    If crossings > 1 Then CHRF = 99
                                 Next
                             Next
                             ' An excess names the digit of the cell just outside the box. Example:
                             ' cages summing to 48 put 3 there.
-                            If justincase = 1 And bbbbb > 45 And bbbbb < 55 Then
+                            If crossings = 1 And bbbbb > 45 And bbbbb < 55 Then
                                 For TALLY = 1 To 9
                                     POSSIBLE_BRANCH(ConX + MASTERMY, aaaaa + c1, TALLY) = False
                                 Next
                                 POSSIBLE_BRANCH(ConX + MASTERMY, aaaaa + c1, bbbbb - 45) = True
-                                justincase = 9
+                                crossings = 9
                             End If
                             ' A shortfall narrows the crossing cell inside the box to 45 minus
                             ' bbbbb.
-                            If justincase = 1 And bbbbb > 35 And bbbbb < 45 Then
+                            If crossings = 1 And bbbbb > 35 And bbbbb < 45 Then
                                 For TALLY = 1 To 9
                                     POSSIBLE_BRANCH(ConX, aaaaa, TALLY) = False
                                 Next
                                 POSSIBLE_BRANCH(ConX, aaaaa, 45 - bbbbb) = True
-                                justincase = 9
+                                crossings = 9
                             End If
                         Next
                     Next
                 End If
             End If
-            For UVW = 2 To 10
+            For cellRow = 2 To 10
                 ' Box index 0..2 from a cells row of 2..10: the expression gives 0 for 2..4, 1 for
-                ' 5..7 and 2 for 8..10. Example: UVW 6 gives Int(1.33) = 1, so the box starts at
+                ' 5..7 and 2 for 8..10. Example: cellRow 6 gives Int(1.33) = 1, so the box starts at
                 ' row 5.
-                XYZ = Int((UVW + 1) / 3 - 1)
-                For UVWX = 2 To 10
-                    MMM = Int((UVWX + 1) / 3 - 1)
+                boxRow = Int((cellRow + 1) / 3 - 1)
+                For cellCol = 2 To 10
+                    boxCol = Int((cellCol + 1) / 3 - 1)
                     For TALLY = 1 To 9
                         ' While generating, every digit starts possible; otherwise only the digits
                         ' the cell's cage allows do. Three copies are kept so row, column and box
                         ' can strike digits separately.
-                        possibleB(TALLY) = generating Or POSSIBLES(c_cells(UVW - 1, UVWX - 1).val, TALLY)
-                        POSSIBLE(TALLY) = generating Or POSSIBLES(c_cells(UVW - 1, UVWX - 1).val, TALLY)
-                        possiblebox(TALLY) = generating Or POSSIBLES(c_cells(UVW - 1, UVWX - 1).val, TALLY)
+                        possibleInRow(TALLY) = generating Or POSSIBLES(c_cells(cellRow - 1, cellCol - 1).val, TALLY)
+                        possibleInCol(TALLY) = generating Or POSSIBLES(c_cells(cellRow - 1, cellCol - 1).val, TALLY)
+                        possibleInBox(TALLY) = generating Or POSSIBLES(c_cells(cellRow - 1, cellCol - 1).val, TALLY)
                     Next
                     ' The candidate string is rebuilt from scratch, and a filled cell ends with an
                     ' empty one.
-                    cells(UVW, UVWX + 22) = ""
-                    If cells(UVW, UVWX) = "" Then
+                    cells(cellRow, cellCol + 22) = ""
+                    If cells(cellRow, cellCol) = "" Then
                         For TALLY = 2 To 10
                             ' "0" plus the trimmed text turns a blank into 0, so only real digits
                             ' are struck.
-                            If CInt("0" + Trim(cells(UVW, TALLY))) > 0 Then possibleB(CInt(cells(UVW, TALLY))) = False
-                            If CInt("0" + Trim(cells(TALLY, UVWX))) > 0 Then POSSIBLE(CInt(cells(TALLY, UVWX))) = False
+                            If CInt("0" + Trim(cells(cellRow, TALLY))) > 0 Then possibleInRow(CInt(cells(cellRow, TALLY))) = False
+                            If CInt("0" + Trim(cells(TALLY, cellCol))) > 0 Then possibleInCol(CInt(cells(TALLY, cellCol))) = False
                         Next
-                        A = MMM * 3 + 2
-                        B = XYZ * 3 + 2
+                        A = boxCol * 3 + 2
+                        B = boxRow * 3 + 2
                         For C = A To A + 2
                             For CHRF = B To B + 2
-                                If CInt("0" + Trim(cells(CHRF, C))) > 0 Then possiblebox(CInt(cells(CHRF, C))) = False
+                                If CInt("0" + Trim(cells(CHRF, C))) > 0 Then possibleInBox(CInt(cells(CHRF, C))) = False
                             Next CHRF
                         Next C
-                        val = c_cells(UVW - 1, UVWX - 1).val
+                        val = c_cells(cellRow - 1, cellCol - 1).val
                         For TALLY = 1 To 9
                             ' The box set also carries the cage rules. Digits already placed in
                             ' the cage are removed, and so are digits outside any fitting
                             ' combination.
-                            If groupUsedNumbers(val, TALLY) Then possiblebox(TALLY) = False
-                            If Not (POSSIBLES(val, TALLY) Or generating) Then possiblebox(TALLY) = False
+                            If groupUsedNumbers(val, TALLY) Then possibleInBox(TALLY) = False
+                            If Not (POSSIBLES(val, TALLY) Or generating) Then possibleInBox(TALLY) = False
                         Next
                         CHR = 0 : CHRF = 0
                         For TALLY = 1 To 9
                             ' When the 45-rule passes left exactly one digit for this cell, that
                             ' digit is used alone and the row, column and box checks are not
                             ' applied.
-                            If POSSIBLE_BRANCH(UVW - 1, UVWX - 1, TALLY) Then CHR = CHR + 1 : CHRF = TALLY
+                            If POSSIBLE_BRANCH(cellRow - 1, cellCol - 1, TALLY) Then CHR = CHR + 1 : CHRF = TALLY
                         Next
                         If CHR = 1 Then
                             ' Str puts a leading space before a positive number, and trimming
                             ' keeps candidate strings as bare digits.
-                            cells(UVW, UVWX + 22) = cells(UVW, UVWX + 22) & LTrim(RTrim(Str(CHRF)))
+                            cells(cellRow, cellCol + 22) = cells(cellRow, cellCol + 22) & LTrim(RTrim(Str(CHRF)))
                         Else
                             For TALLY = 1 To 9
-                                If possibleB(TALLY) And POSSIBLE(TALLY) And possiblebox(TALLY) And POSSIBLE_BRANCH(UVW - 1, UVWX - 1, TALLY) Then cells(UVW, UVWX + 22) = cells(UVW, UVWX + 22) & LTrim(RTrim(Str(TALLY)))
+                                If possibleInRow(TALLY) And possibleInCol(TALLY) And possibleInBox(TALLY) And POSSIBLE_BRANCH(cellRow - 1, cellCol - 1, TALLY) Then cells(cellRow, cellCol + 22) = cells(cellRow, cellCol + 22) & LTrim(RTrim(Str(TALLY)))
                             Next
                         End If
                     Else
-                        cells(UVW, UVWX + 22) = ""
+                        cells(cellRow, cellCol + 22) = ""
                     End If
                 Next
             Next
@@ -558,16 +558,16 @@ Partial Public Class Form1
                         ' gives 2 - 1 = 1. A lone single digit also qualifies, and an empty string
                         ' never does.
                         bbbbb = Len(cells(A, B))
-                        AAA = cells(A, B)
+                        subset = cells(A, B)
                         For CHRF = B + 1 To 32
-                            If cells(A, CHRF) = AAA Then bbbbb = bbbbb - 1
+                            If cells(A, CHRF) = subset Then bbbbb = bbbbb - 1
                         Next
                         If bbbbb = 1 Then
                             For CHRF = 24 To 32
-                                If Not (cells(A, CHRF) = AAA) Then
+                                If Not (cells(A, CHRF) = subset) Then
                                     For ccc = 1 To Len(cells(A, CHRF))
-                                        For eee = 1 To Len(AAA)
-                                            If Mid(cells(A, CHRF), ccc, 1) = Mid(AAA, eee, 1) Then
+                                        For eee = 1 To Len(subset)
+                                            If Mid(cells(A, CHRF), ccc, 1) = Mid(subset, eee, 1) Then
                                                 ' A length of 9 in Mid is enough because a candidate
                                                 ' string holds at most nine digits.
                                                 cells(A, CHRF) = Mid(cells(A, CHRF), 1, ccc - 1) + Mid(cells(A, CHRF), ccc + 1, 9)
@@ -583,16 +583,16 @@ Partial Public Class Form1
                     ' Column version. A stops at 9 because the last row has nothing after it.
                     For A = 2 To 9
                         bbbbb = Len(cells(A, B))
-                        AAA = cells(A, B)
+                        subset = cells(A, B)
                         For CHRF = A + 1 To 10
-                            If cells(CHRF, B) = AAA Then bbbbb = bbbbb - 1
+                            If cells(CHRF, B) = subset Then bbbbb = bbbbb - 1
                         Next
                         If bbbbb = 1 Then
                             For CHRF = 2 To 10
-                                If Not (cells(CHRF, B) = AAA) Then
+                                If Not (cells(CHRF, B) = subset) Then
                                     For ccc = 1 To Len(cells(CHRF, B))
-                                        For eee = 1 To Len(AAA)
-                                            If Mid(cells(CHRF, B), ccc, 1) = Mid(AAA, eee, 1) Then
+                                        For eee = 1 To Len(subset)
+                                            If Mid(cells(CHRF, B), ccc, 1) = Mid(subset, eee, 1) Then
                                                 cells(CHRF, B) = Mid(cells(CHRF, B), 1, ccc - 1) + Mid(cells(CHRF, B), ccc + 1, 9)
                                             End If
                                         Next
