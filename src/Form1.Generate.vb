@@ -526,15 +526,15 @@ Replay3:
                         minis(k).Minipic.Visible = False
                     Next
                     paintCHOICES()
-                    shitHappened = True
+                    boardChanged = True
                     DISPLAYMINIS = False
                     dragging = False
                 End If
 
             End With
         End If
-        If shitHappened Then
-            shitHappened = False
+        If boardChanged Then
+            boardChanged = False
             getOPTIONS()
         End If
     End Sub
@@ -759,14 +759,14 @@ Replay3:
     End Sub
 
     Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
-        Dim ooo As String = "KILLER! Registration is simple." & vbCrLf & vbCrLf
-        ooo = ooo & "Register via PayPal (WWW.PAYPAL.COM) sending $10 (or £5) to registrations@puzzlehouse.example" & vbCrLf
-        ooo = ooo & "In return you will receive a registration code which will stop the nag screen" & vbCrLf
-        ooo = ooo & "and will also enable you to get free updates released in response to user " & vbCrLf
-        ooo = ooo & "requests and innovations! - and enable SOLVER MODE!!!" & vbCrLf & vbCrLf
-        ooo = ooo & "If you're enjoying using the program please support its developer!" & vbCrLf
+        Dim registerInfo As String = "KILLER! Registration is simple." & vbCrLf & vbCrLf
+        registerInfo = registerInfo & "Register via PayPal (WWW.PAYPAL.COM) sending $10 (or £5) to registrations@puzzlehouse.example" & vbCrLf
+        registerInfo = registerInfo & "In return you will receive a registration code which will stop the nag screen" & vbCrLf
+        registerInfo = registerInfo & "and will also enable you to get free updates released in response to user " & vbCrLf
+        registerInfo = registerInfo & "requests and innovations! - and enable SOLVER MODE!!!" & vbCrLf & vbCrLf
+        registerInfo = registerInfo & "If you're enjoying using the program please support its developer!" & vbCrLf
 
 
-        MsgBox(ooo, MsgBoxStyle.Information, "Registration Info")
+        MsgBox(registerInfo, MsgBoxStyle.Information, "Registration Info")
     End Sub
 End Class

@@ -439,12 +439,12 @@ Partial Public Class Form1
         Randomize()
 
         ' TextBox1 chooses which mask is loaded.
-        Dim imageREF As Integer = CInt(TextBox1.Text)
+        Dim masqueNumber As Integer = CInt(TextBox1.Text)
         numGroups = 0
         For m = 1 To 9
             For t = 1 To 9
-                c_cells(m, t).val = masques(imageREF, m, t)
-                grid(m, t).val = masques(imageREF, m, t)
+                c_cells(m, t).val = masques(masqueNumber, m, t)
+                grid(m, t).val = masques(masqueNumber, m, t)
                 ' The cage count is taken as the largest cage number, so cages are expected to be
                 ' numbered from 1 without gaps.
                 numGroups = Math.Max(numGroups, grid(m, t).val)
@@ -549,7 +549,7 @@ Partial Public Class Form1
         txtyoffset = 9
         txtSIZE = 14
         minitxtSIZE = 7
-        possibiliitySIZE = 8
+        possibilitySIZE = 8
 
         tickness2 = 1
         tickness = 4
@@ -570,7 +570,7 @@ Partial Public Class Form1
         txtyoffset = 9
         txtSIZE = 24
         minitxtSIZE = 7
-        possibiliitySIZE = 15
+        possibilitySIZE = 15
         tickness2 = 1
         tickness = 4
 
@@ -586,7 +586,7 @@ Partial Public Class Form1
         MainPuzzle.Top = informationBAR.Height
         txtSIZE = 34
         minitxtSIZE = 10
-        possibiliitySIZE = 25
+        possibilitySIZE = 25
         pencilTXToffset = 15
         txtXoffset = 15
         txtyoffset = 12
@@ -731,11 +731,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        Dim questionStr As String
-        questionStr = "          Killer!     Version 6.66 " & vbCrLf & vbCrLf
-        questionStr = questionStr & "Killer! SuDoku created by GarmeVio" & vbCrLf
-        questionStr = questionStr & "All rights reserved, Copyright 2006." & vbCrLf
-        MsgBox(questionStr, MsgBoxStyle.SystemModal, "Killer!")
+        Dim aboutText As String
+        aboutText = "          Killer!     Version 6.66 " & vbCrLf & vbCrLf
+        aboutText = aboutText & "Killer! SuDoku created by GarmeVio" & vbCrLf
+        aboutText = aboutText & "All rights reserved, Copyright 2006." & vbCrLf
+        MsgBox(aboutText, MsgBoxStyle.SystemModal, "Killer!")
 
     End Sub
 

@@ -34,7 +34,7 @@ Partial Public Class Form1
         Dim k As Integer
         Dim col1 As Integer
         Dim row1 As Integer
-        Dim ABC As Long
+        Dim vspacx As Long
         Dim vpos As Long
         Dim dx As Integer
         If globalz1.offscreen IsNot Nothing Then globalz1.offscreen.Dispose()
@@ -46,7 +46,7 @@ Partial Public Class Form1
         br4 = New SolidBrush(Color.Green)
         Dim txtXoffsetx, txtyoffsetx, txtSIZEx, minitxtSIZEx, tickness2x, ticknessx As Long
         Dim brush1 As New SolidBrush(Color.White)
-        Dim tftransferx As Long
+        Dim gapeyx As Long
         sf1 = New StringFormat
         sf1.FormatFlags = StringFormatFlags.NoWrap
         ev.Graphics.Clear(Color.White)
@@ -54,8 +54,8 @@ Partial Public Class Form1
 
         ' Save the screen layout values before the print values overwrite them. They are put back
         ' after all drawing, so a Return added in between would leave the screen with print sizes.
-        tftransferx = gapey
-        ABC = vspac
+        gapeyx = gapey
+        vspacx = vspac
         txtXoffsetx = txtXoffset
         txtyoffsetx = txtyoffset
         txtSIZEx = txtSIZE
@@ -309,9 +309,9 @@ Partial Public Class Form1
 
         ' Restore the screen layout values saved before drawing. This must stay after every draw
         ' call that uses them.
-        gapey = tftransferx
+        gapey = gapeyx
 
-        vspac = ABC
+        vspac = vspacx
 
         txtXoffset = txtXoffsetx
         txtyoffset = txtyoffsetx

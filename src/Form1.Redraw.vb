@@ -52,7 +52,7 @@ Partial Public Class Form1
         Dim cell_font As New Font("Arial", txtSIZE), mtxt_font As New Font("Arial", minitxtSIZE), backbrush As New SolidBrush(Color.Black), grpbrush As New SolidBrush(Color.DarkRed), pencilbrush As New SolidBrush(Color.Green), cellbrush As New SolidBrush(Color.White)
         Dim sf As New StringFormat()
         sf.FormatFlags = StringFormatFlags.NoClip
-        Dim rand As Integer
+        Dim mark As Integer
 
 
         If offscreen IsNot Nothing Then offscreen.Dispose()
@@ -91,8 +91,8 @@ Partial Public Class Form1
                 strng = c_cells(i, j).val
 
                 gp.DrawString(strng, cell_font, backbrush, px + txtXoffset, py + txtyoffset, sf)
-                For rand = 1 To 9
-                    grid(i, j).pencilMarks(rand) = False
+                For mark = 1 To 9
+                    grid(i, j).pencilMarks(mark) = False
 
                 Next
 
@@ -212,7 +212,7 @@ Partial Public Class Form1
         Dim cell_font As New Font("Arial", txtSIZE), mtxt_font As New Font("Arial", minitxtSIZE), backbrush As New SolidBrush(Color.Black), grpbrush As New SolidBrush(Color.DarkRed), pencilbrush As New SolidBrush(Color.Green), cellbrush As New SolidBrush(Color.White)
         Dim sf As New StringFormat()
         sf.FormatFlags = StringFormatFlags.NoClip
-        Dim rand As Integer
+        Dim mark As Integer
 
 
         If offscreen IsNot Nothing Then offscreen.Dispose()
@@ -246,15 +246,15 @@ Partial Public Class Form1
                 strng = cells(i + 1, j + 1)
                 ' An empty square shows its pencil marks. A filled square shows its digit.
                 If strng = "" Then
-                    For rand = 1 To 9
+                    For mark = 1 To 9
                         strng = ""
                         ' Str puts a leading space before a positive number, so the mark is drawn
                         ' as " 5", not "5".
-                        If grid(i, j).pencilMarks(rand) = True Then strng = Str(rand)
-                        ' Marks form a 3×3 block. For rand = 8, the column is (7 Mod 3) = 1 and
+                        If grid(i, j).pencilMarks(mark) = True Then strng = Str(mark)
+                        ' Marks form a 3×3 block. For mark = 8, the column is (7 Mod 3) = 1 and
                         ' the row is Int(7 / 3) = 2, so the mark sits one minitxtSIZE right and
                         ' two txtyoffset down.
-                        gp.DrawString(strng, mtxt_font, pencilbrush, pencilTXToffset + px + ((rand - 1) Mod 3) * minitxtSIZE, Int((rand - 1) / 3) * txtyoffset + py + pencilTXToffset, sf)
+                        gp.DrawString(strng, mtxt_font, pencilbrush, pencilTXToffset + px + ((mark - 1) Mod 3) * minitxtSIZE, Int((mark - 1) / 3) * txtyoffset + py + pencilTXToffset, sf)
                     Next
                 Else
 
@@ -265,8 +265,8 @@ Partial Public Class Form1
                     gp.DrawString(strng, cell_font, backbrush, px + txtXoffset, py + txtyoffset, sf)
                     ' Marks are cleared on a filled square, so they do not come back if the digit
                     ' is erased.
-                    For rand = 1 To 9
-                        grid(i, j).pencilMarks(rand) = False
+                    For mark = 1 To 9
+                        grid(i, j).pencilMarks(mark) = False
                     Next
                 End If
 

@@ -10,7 +10,7 @@ Partial Public Class Form1
         Dim wrongSquares As Integer = 0
         Dim pensolutions As New Pen(Color.Black, globalz1.txtSIZE)
         Dim pencilAS As New Pen(Color.Red, 4)
-        Dim PAINTGRIDLINES As New SolidBrush(Color.White)
+        Dim cellbrush As New SolidBrush(Color.White)
         Dim fontway As Font
         Dim solutionfont As Font
         Dim minifont As Font
@@ -32,7 +32,7 @@ Partial Public Class Form1
         ' The cells start one gapey in from the panel's corner; with gapey 40 the white board
         ' covers 40 to 400 and the rest keeps BACKCOL. The panel must be at least gapey * 10 wide
         ' and high for the far frame lines to land on the bitmap.
-        g.FillRectangle(PAINTGRIDLINES, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
+        g.FillRectangle(cellbrush, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
         globalz1.hspac = 0
 
         '******************************************************************************************
@@ -248,7 +248,7 @@ Partial Public Class Form1
         Dim hard As New SolidBrush(Color.Black)
         Dim brushGroupTotals As New SolidBrush(Color.DarkRed)
         Dim brushsolutions As New SolidBrush(Color.Green)
-        Dim PAINTGRIDLINES As New SolidBrush(Color.White)
+        Dim cellbrush As New SolidBrush(Color.White)
         Dim g As Graphics
 
         Dim format As New StringFormat()
@@ -258,7 +258,7 @@ Partial Public Class Form1
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         g = Graphics.FromImage(globalz1.offscreen)
         g.Clear(globalz1.BACKCOL)
-        g.FillRectangle(PAINTGRIDLINES, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
+        g.FillRectangle(cellbrush, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
 
         globalz1.hspac = 0
 
@@ -300,7 +300,7 @@ Partial Public Class Form1
                 ' line, minitxtSIZE + 2 pixels below the last. A 9-character string with
                 ' minitxtSIZE 8 gives lines at 0, 10 and 20. An empty string draws nothing.
                 While Len(solution) > 0
-                    g.DrawString(Mid(solution, 1, 3), minifont, hard, offsetx + globalz1.possibiliitySIZE, offsety + globalz1.possibiliitySIZE + pencil, format)
+                    g.DrawString(Mid(solution, 1, 3), minifont, hard, offsetx + globalz1.possibilitySIZE, offsety + globalz1.possibilitySIZE + pencil, format)
                     pencil = pencil + globalz1.minitxtSIZE + 2
                     solution = Mid(solution, 4)
                 End While
@@ -429,7 +429,7 @@ Partial Public Class Form1
         Dim minifont As New Font("Arial", globalz1.minitxtSIZE)
         Dim val As Integer
         Dim g As Graphics
-        Dim PAINTGRIDLINES As New SolidBrush(Color.White)
+        Dim cellbrush As New SolidBrush(Color.White)
         globalz1.hspac = 0
         Dim format As New StringFormat()
         format.FormatFlags = StringFormatFlags.NoClip
@@ -438,7 +438,7 @@ Partial Public Class Form1
         globalz1.offscreen = New Bitmap(MainPuzzle.Width, MainPuzzle.Height)
         g = Graphics.FromImage(globalz1.offscreen)
         g.Clear(globalz1.BACKCOL)
-        g.FillRectangle(PAINTGRIDLINES, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
+        g.FillRectangle(cellbrush, globalz1.gapey, globalz1.gapey, globalz1.gapey * 9, globalz1.gapey * 9)
 
         For grd As Integer = 1 To 10
             globalz1.hspac = globalz1.hspac + globalz1.gapey

@@ -70,11 +70,11 @@ Module globalz1
     Public txtyoffset As Integer
     Public txtSIZE As Integer
     Public minitxtSIZE As Integer
-    Public possibiliitySIZE As Integer
+    Public possibilitySIZE As Integer
     Public pencilTXToffset As Integer
     Public solverMODE As Boolean = False
     Public slapper, slapx, slapy, slapval As Integer
-    Public shitHappened As Boolean
+    Public boardChanged As Boolean
     Public f As Form
     Public photos As ImageList
     Public difficultyLevel As Integer

@@ -39,7 +39,7 @@ Public Class miniSquare
                 minis(i).Minipic.Visible = False
             Next
         End If
-        shitHappened = True
+        boardChanged = True
         ' Reset so the next picker click enters a digit unless dragging is set again.
         dragging = False
     End Sub

@@ -30,7 +30,7 @@ Public Class square
                 minis(handi).Minipic.Top = minis(handi).Minipic.Top - gapee_y + pic.Top + pic.Height / 2
                 minis(handi).Minipic.Visible = True
             Next
-            shitHappened = True
+            boardChanged = True
         End If
     End Sub
 
