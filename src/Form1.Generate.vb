@@ -189,9 +189,7 @@ Replay3:
         Dim usedHORIZ(0 To 10) As Boolean
         outputFromGrid = True
 
-        Dim counterREPEAT As Long
         Dim checkANS As Integer
-        counterREPEAT = 0
         ' Every row and column must contain each digit 1-9. CInt("0" & "") is 0 for an empty cell,
         ' which marks slot 0 that the check ignores. Any missing digit redoes the whole grid from
         ' Replay3.
@@ -216,7 +214,7 @@ Replay3:
 
     End Sub
     Public Sub GenerateRandomMasque()
-        Dim i, j, k, skillLvl1 As Integer
+        Dim i, j, k, cageNumber As Integer
         Dim stRow, stCol As Integer
         Dim usedOne As Boolean
 
@@ -237,7 +235,7 @@ Replay3:
 
             Randomize()
 
-            skillLvl1 = 0
+            cageNumber = 0
             ' Start cells cover only the first six values of the first index; the mirror in setME
             ' reaches the rest of the grid.
             For stCol = 1 To 6
@@ -246,7 +244,7 @@ Replay3:
                         ' Ids go up by two per start cell because setME uses this id for the cell
                         ' and id+1 for its mirror. setME overwrites whatever a cell held, so a
                         ' later cage may take cells from an earlier one.
-                        skillLvl1 = skillLvl1 + 2
+                        cageNumber = cageNumber + 2
                         usedOne = True
                         While usedOne
                             ' k is Rnd() times the skill value, rounded, so that value caps which
@@ -256,41 +254,41 @@ Replay3:
                             k = Rnd() * CInt(skillLVL.Text)
                             usedOne = False
                             If k = 1 Or k = 2 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
                             ElseIf k = 3 Or k = 4 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
                             ElseIf k = 5 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
-                                setME(stCol + 1, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
+                                setME(stCol + 1, stRow + 1, cageNumber)
                             ElseIf k = 6 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
                             ElseIf k = 7 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
-                                setME(stCol, stRow + 2, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
+                                setME(stCol, stRow + 2, cageNumber)
                             ElseIf k = 8 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
-                                setME(stCol + 2, stRow, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
+                                setME(stCol + 2, stRow, cageNumber)
                             ElseIf k = 9 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
-                                setME(stCol + 1, stRow + 1, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
+                                setME(stCol + 1, stRow + 1, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
                             ElseIf k = 10 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
-                                setME(stCol + 1, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
+                                setME(stCol + 1, stRow + 1, cageNumber)
                             ElseIf k = 11 Then
-                                setME(stCol, stRow, skillLvl1)
-                                setME(stCol, stRow + 1, skillLvl1)
-                                setME(stCol + 1, stRow, skillLvl1)
-                                setME(stCol + 1, stRow + 1, skillLvl1)
+                                setME(stCol, stRow, cageNumber)
+                                setME(stCol, stRow + 1, cageNumber)
+                                setME(stCol + 1, stRow, cageNumber)
+                                setME(stCol + 1, stRow + 1, cageNumber)
                             Else
                                 usedOne = True
                             End If
@@ -299,9 +297,9 @@ Replay3:
                     End If
                 Next
             Next
-            ' Ids for cells left over start above skillLvl1+1, the last id the mirrored pairs
+            ' Ids for cells left over start above cageNumber+1, the last id the mirrored pairs
             ' used.
-            groupCOUNT = skillLvl1 + 2
+            groupCOUNT = cageNumber + 2
             For stCol = 1 To 9
                 For stRow = 1 To 9
                     If c_cells(stCol, stRow).val = -1 Then
