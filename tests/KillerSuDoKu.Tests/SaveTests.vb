@@ -53,7 +53,12 @@ Public Class SaveTests
                     Assert.Equal(CStr(count + 1), File.ReadLines(layouts).First())
                     game.MenuItem11.PerformClick()
                     Dim newLayout = Squares(Function(i, j) c_cells(i, j).val)
-                    Assert.NotEqual(layout, newLayout)
+                    ' After 15 failed grids New Game falls back on the stored layout it names, which may be this one.
+                    If game.TextBox1.Text = "new" Then
+                        Assert.NotEqual(layout, newLayout)
+                    Else
+                        Assert.Equal(Squares(Function(i, j) masques(CInt(game.TextBox1.Text.Trim("["c, "]"c)), i, j)), newLayout)
+                    End If
                     ' What New Game leaves in the box ("new" or "[n]"), or a number past the last layout, loads nothing.
                     game.LOADGRID.PerformClick()
                     game.TextBox1.Text = CStr(count + 2)
